@@ -12,7 +12,7 @@ Public Class monstpic
             LoadFile = dlgOpen.FileName
 
             'ファイルパス前の部分を変数SaveFolderに代入する
-            SaveFolder = LoadFile.Substring(0, LoadFile.LastIndexOf("\") + 1)
+            SaveFolder = LoadFile.Substring(0, LoadFile.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
         End If
     End Sub
     Private Sub btnDirectory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDirectory.Click
@@ -24,8 +24,8 @@ Public Class monstpic
             '変数SaveFolderに選択したフォルダのパスを入れる
             SaveFolder = dlgFolder.SelectedPath
 
-            '末尾に\がない場合は追記する
-            If Not SaveFolder.EndsWith("\") Then SaveFolder += "\"
+            '末尾に区切り文字がない場合は追記する
+            If Not SaveFolder.EndsWith(IO.Path.DirectorySeparatorChar) Then SaveFolder += IO.Path.DirectorySeparatorChar
         End If
 
     End Sub

@@ -101,7 +101,6 @@ Public Class monstpic
                         Num += 1
                     Case System.Windows.Forms.DialogResult.Cancel
                         Graph.Dispose()
-                        Bitmap.Dispose()
                         Exit Do
                 End Select
             Loop

@@ -67,6 +67,8 @@ Public Class monstpicTests
         For i = 0 To 3
             AssertPicture(pictures(i), shown(i))
         Next
+        ' After Cancel the last picture stays on show.
+        AssertPicture(pictures(3), New Bitmap(Window.picDisp.Image))
         AssertPicture(pictures(0), New Bitmap(IO.Path.Combine(Folder, "monster000.bmp")))
         AssertPicture(pictures(2), New Bitmap(IO.Path.Combine(Folder, "monster001.bmp")))
         Assert.False(IO.File.Exists(IO.Path.Combine(Folder, "monster002.bmp")))

@@ -42,7 +42,7 @@ Public Class monstpic
         Dim Num As Integer = 0
         Dim Stream As IO.Stream
 
-        Stream = IO.File.Open(LoadFile, IO.FileMode.Open)
+        Stream = IO.File.Open(LoadFile, IO.FileMode.Open, IO.FileAccess.Read)
         Using Reader As New IO.BinaryReader(Stream)
 
             Dim Bitmap As Drawing.Bitmap
@@ -73,12 +73,15 @@ Public Class monstpic
                 With picDisp
                     Bitmap = New Drawing.Bitmap(W, H)
                     .Size = New Size(W, H)
+                    ' The picture on show until now is no longer needed.
+                    If .Image IsNot Nothing Then .Image.Dispose()
                     .Image = Bitmap
                     Graph = Drawing.Graphics.FromImage(.Image)
                 End With
 
                 '背景を白で塗り潰す
                 Graph.Clear(Color.White)
+                Graph.Dispose()
 
                 For Y = 0 To H - 1
                     For X = 0 To W - 1
